@@ -45,7 +45,7 @@ Module Driver
         Return dialog.FileName
     End Function
 
-    Function Field(form As fMain, name As String) As FieldInfo
+    Function Field(name As String) As FieldInfo
         Return GetType(fMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
     End Function
 

@@ -36,12 +36,12 @@ Public Class StartTests
             "CLR_BARSMENU_BACK...........: 333333",
             "CLR_BARSMENU................: 333333"})
         Using form As New fMain
-            Field(form, "sCommPath").SetValue(form, folder)
-            Field(form, "CLR_WORKSPACE").SetValue(form, Color.Orange)
+            Field("sCommPath").SetValue(form, folder)
+            Field("CLR_WORKSPACE").SetValue(form, Color.Orange)
             GetType(fMain).GetMethod("CaricaColori", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, Nothing)
             Assert.Equal(Color.Red.ToArgb, form.BackColor.ToArgb)
             Assert.Equal(Color.Lime.ToArgb, form.picTitle.BackColor.ToArgb)
-            Assert.Equal(Color.Orange, Field(form, "CLR_WORKSPACE").GetValue(form))
+            Assert.Equal(Color.Orange, Field("CLR_WORKSPACE").GetValue(form))
         End Using
     End Sub
 
