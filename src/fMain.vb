@@ -166,7 +166,7 @@ Public Class fMain
 
             ' Any "[...]" header ends the current style's section, so only lines between "[style]"
             ' and the next header are read.
-            If bStart And line.Substring(0, 1) = "[" Then
+            If bStart And line.StartsWith("[") Then
                 bStart = False
             End If
 
@@ -252,6 +252,8 @@ Public Class fMain
         ' means an export is running. This text must match the designer text and every place that
         ' resets it.
         If cmdExport.Text = "Export contacts" Then
+            ' A stopped worker may still be running until its next cancel check.
+            If wrkLoad.IsBusy Or wrkDropTB.IsBusy Then Exit Sub
 
             cmdExport.Text = "Stop Export"
             EnableAllComponent(False)
@@ -316,7 +318,7 @@ Public Class fMain
         xlWorkbook = xlApp.Workbooks.Add
         Try
             ' The name of the first sheet depends on Excel's language, so the Italian, English and
-            ' Spanish names are tried in turn.
+            ' Spanish names are tried in turn, then the first sheet by position.
             xlWorksheet = xlWorkbook.Sheets("foglio1")
         Catch ex As Exception
             Try
@@ -325,7 +327,7 @@ Public Class fMain
                 Try
                     xlWorksheet = xlWorkbook.Sheets("hoja1")
                 Catch ex2 As Exception
-
+                    xlWorksheet = xlWorkbook.Sheets(1)
                 End Try
             End Try
         End Try
@@ -532,6 +534,10 @@ Public Class fMain
                 busyConnection.Open()
             Catch ex1 As Exception
                 MsgBox(ex.Message & vbCrLf & vbCrLf & ex1.Message, MsgBoxStyle.Information, "Attention")
+                ' Ends as a stop, with no rows left from an earlier export.
+                sBody = ""
+                STOPPED = True
+                Exit Sub
             End Try
 
         End Try
@@ -700,8 +706,10 @@ Public Class fMain
         lblRecords.Text = "Exported: " & iCurr.ToString("###,###,###,###,##0")
         If FINISH Or STOPPED Then
 
-            ' CancelAsync only sets CancellationPending. The worker stops at its next row check.
+            ' CancelAsync only sets CancellationPending. The worker stops at its next row check, and
+            ' the output is written on a later tick, once the worker has ended.
             If wrkLoad.IsBusy AndAlso wrkLoad.WorkerSupportsCancellation Then wrkLoad.CancelAsync()
+            If wrkLoad.IsBusy Then Exit Sub
             tmrLoad.Enabled = False
             ' Both flags are cleared so the next export's timer does not stop on its first tick.
             FINISH = False
@@ -749,7 +757,7 @@ Public Class fMain
                     IntesBody &= """" & "Date3" & """;"
                     IntesBody &= """" & "Time1" & """;"
                     IntesBody &= """" & "Time2" & """;"
-                    IntesBody &= """" & "Time3" & """;"
+                    IntesBody &= """" & "Time3" & """"
 
                     IntesBody &= vbCrLf
 
@@ -783,6 +791,7 @@ Public Class fMain
         ' Draws a 4-pixel line in the workspace colour along the bottom edge of the title bar.
         Dim pn As Pen = New Pen(CLR_WORKSPACE, 4)
         e.Graphics.DrawLine(pn, 0, (picTitle.Height - 1), picTitle.Width, (picTitle.Height - 1))
+        pn.Dispose()
 
     End Sub
 
@@ -790,6 +799,7 @@ Public Class fMain
         ' Draws a 4-pixel line in the workspace colour along the top edge of the bottom bar.
         Dim pn As Pen = New Pen(CLR_WORKSPACE, 4)
         e.Graphics.DrawLine(pn, 0, 1, picBottom.Width, 1)
+        pn.Dispose()
 
     End Sub
 
@@ -799,7 +809,7 @@ Public Class fMain
         lblRecords.Text = "Exporting..."
         If FINISH Or STOPPED Then
 
-            If wrkLoad.IsBusy AndAlso wrkLoad.WorkerSupportsCancellation Then wrkLoad.CancelAsync()
+            If wrkDropTB.IsBusy AndAlso wrkDropTB.WorkerSupportsCancellation Then wrkDropTB.CancelAsync()
             tmrDropTB.Enabled = False
             FINISH = False
             STOPPED = False
@@ -833,6 +843,8 @@ Public Class fMain
                 busyConnection.Open()
             Catch ex1 As Exception
                 MsgBox(ex.Message & vbCrLf & vbCrLf & ex1.Message, MsgBoxStyle.Information, "Attention")
+                STOPPED = True
+                Exit Sub
             End Try
 
         End Try

@@ -23,6 +23,20 @@ Module Driver
     Function Export(form As fMain, opt As RadioButton, dialog As SaveFileDialog, Optional thenStop As Boolean = False) As String
         dialog.InitialDirectory = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         opt.Checked = True
+        ClickExport(form)
+        If thenStop Then form.cmdExport.PerformClick()
+        Dim deadline = Date.Now.AddSeconds(30)
+        Do While (form.tmrLoad.Enabled Or form.tmrDropTB.Enabled) And Date.Now < deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return dialog.FileName
+    End Function
+
+    ''' <summary>
+    ''' Clicks Export and saves under the file name that the save dialog offers, if one opens.
+    ''' </summary>
+    Sub ClickExport(form As fMain)
         Dim accept As New Timer With {.Interval = 200}
         AddHandler accept.Tick, Sub()
                                     For Each open As Form In Application.OpenForms
@@ -34,16 +48,12 @@ Module Driver
                                     Next
                                 End Sub
         accept.Start()
-        form.cmdExport.PerformClick()
-        accept.Dispose()
-        If thenStop Then form.cmdExport.PerformClick()
-        Dim deadline = Date.Now.AddSeconds(30)
-        Do While (form.tmrLoad.Enabled Or form.tmrDropTB.Enabled) And Date.Now < deadline
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return dialog.FileName
-    End Function
+        Try
+            form.cmdExport.PerformClick()
+        Finally
+            accept.Dispose()
+        End Try
+    End Sub
 
     Function Field(name As String) As FieldInfo
         Return GetType(fMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)

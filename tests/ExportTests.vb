@@ -73,13 +73,42 @@ Public Class ExportTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A lock on the database holds the worker in its query, so Stop comes while it still runs.
+    ''' </summary>
     <Fact>
-    Sub StopDuringAnExportReturnsTheFormToIdle()
+    Sub StopDuringAnExportWaitsForTheWorkerAndReturnsTheFormToIdle()
         Using form = ShowMain()
-            Export(form, form.optExpCsvAll, form.cdlSaveCsv, thenStop:=True)
+            Dim lock As New OleDbConnection("Data Source=" & Field("sPathDBase").GetValue(form))
+            lock.Open()
+            Call New OleDbCommand("begin exclusive", lock).ExecuteNonQuery()
+            Dim restartError As Exception = Nothing
+            Dim restart As New Timer With {.Interval = 1500}
+            AddHandler restart.Tick, Sub()
+                                         restart.Stop()
+                                         ' Export again while the stopped worker still waits.
+                                         form.optExpExcelAll.Checked = True
+                                         form.cdlSaveXls.InitialDirectory = form.cdlSaveCsv.InitialDirectory
+                                         Try
+                                             ClickExport(form)
+                                         Catch ex As InvalidOperationException
+                                             restartError = ex
+                                         End Try
+                                         Call New OleDbCommand("rollback", lock).ExecuteNonQuery()
+                                     End Sub
+            Dim file As String
+            Try
+                restart.Start()
+                file = Export(form, form.optExpCsvAll, form.cdlSaveCsv, thenStop:=True)
+            Finally
+                restart.Dispose()
+                lock.Close()
+            End Try
+            Assert.Null(restartError)
+            Assert.False(form.wrkLoad.IsBusy)
+            Assert.Equal(1, IO.File.ReadAllLines(file).Length)
             Assert.Equal("Export contacts", form.cmdExport.Text)
             Assert.True(form.optExpExcelAll.Enabled)
-            Assert.False(form.wrkLoad.IsBusy)
             Assert.Equal(0, form.prgExport.Value)
         End Using
     End Sub

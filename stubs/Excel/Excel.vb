@@ -33,11 +33,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' Fails for a name the workbook lacks, as Excel does.
+        ''' Takes a name or a position from 1. Fails for a sheet the workbook lacks, as Excel does.
         ''' </summary>
-        Public ReadOnly Property Sheets(name As String) As Worksheet
+        Public ReadOnly Property Sheets(index As Object) As Worksheet
             Get
-                Return New Worksheet(Book.Worksheet(name))
+                Return New Worksheet(Book.Worksheet(index))
             End Get
         End Property
 
