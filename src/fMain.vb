@@ -57,19 +57,18 @@ Public Class fMain
 
     Private Sub fMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim sNff As String
+        Dim sSettingsFile As String
 
 
         sCommPath = Environment.GetFolderPath(System.Environment.SpecialFolder.CommonDocuments)
         sCommPath &= "\Meldalin System Data\Mailing List Studio 4\"
 
         ' A plain text file despite the .dll extension.
-        sNff = sCommPath & "pathDBase.dll"
-        Dim objR01 As StreamReader = New StreamReader(sNff)
-        Dim line As String
+        sSettingsFile = sCommPath & "pathDBase.dll"
+        Dim objReader As StreamReader = New StreamReader(sSettingsFile)
         Dim sPath As String
-        line = objR01.ReadLine()
-        sPath = objR01.ReadLine
+        objReader.ReadLine()
+        sPath = objReader.ReadLine
         ' "XXX" on the second line means the database is in the default place in the common
         ' folder. Any other value is taken as the full path. The first line is read and ignored.
         If sPath = "XXX" Then
@@ -77,7 +76,7 @@ Public Class fMain
         Else
             sPathDBase = sPath
         End If
-        objR01.Close()
+        objReader.Close()
 
         CaricaColori()
 
@@ -141,7 +140,7 @@ Public Class fMain
     ''' </summary>
     Private Sub CaricaColori()
         Dim mFName As String
-        Dim Asc As StreamReader
+        Dim objReader As StreamReader
         Dim line As String
         Dim gestFile As String
         Dim bStart As Boolean
@@ -152,17 +151,17 @@ Public Class fMain
         gestFile = sCommPath & "colorSchema3.dll"
 
         ' Nome colore
-        Asc = New StreamReader(mFName)
-        line = Asc.ReadLine()
-        ColorStyle = Asc.ReadLine()
-        Asc.Close()
+        objReader = New StreamReader(mFName)
+        objReader.ReadLine()
+        ColorStyle = objReader.ReadLine()
+        objReader.Close()
 
 
         ' Recupero colore
-        Asc = New StreamReader(gestFile)
+        objReader = New StreamReader(gestFile)
         bStart = False
-        Do While Not Asc.EndOfStream
-            line = Asc.ReadLine()
+        Do While Not objReader.EndOfStream
+            line = objReader.ReadLine()
 
             ' Any "[...]" header ends the current style's section, so only lines between "[style]"
             ' and the next header are read.
@@ -204,7 +203,7 @@ Public Class fMain
                 End If
             End If
         Loop
-        Asc.Close()
+        objReader.Close()
 
         'carico il colore sulle gui
         Me.BackColor = CLR_BARSMENU_BACK
