@@ -144,7 +144,7 @@ Public Class fMain
         Dim line As String
         Dim gestFile As String
         Dim bStart As Boolean
-        Dim FullLine As String
+        Dim sLabel As String
 
         'File Principale
         mFName = sCommPath & "colorSchema2.dll"
@@ -178,25 +178,25 @@ Public Class fMain
                 ' Lines of 30 characters or fewer cannot carry a value and are skipped. Colours
                 ' not listed in the section keep the value they had.
                 If line.Length > 30 Then
-                    FullLine = line.Substring(0, 30)
-                    If FullLine = "CLR_WORKSPACE...............: " Then
+                    sLabel = line.Substring(0, 30)
+                    If sLabel = "CLR_WORKSPACE...............: " Then
                         CLR_WORKSPACE = ColoreDaRiga(line)
                         Continue Do
                     End If
 
-                    If FullLine = "CLR_BARSMENU................: " Then
+                    If sLabel = "CLR_BARSMENU................: " Then
                         CLR_BARSMENU = ColoreDaRiga(line)
                         Continue Do
                     End If
-                    If FullLine = "CLR_BARSMENU_BACK...........: " Then
+                    If sLabel = "CLR_BARSMENU_BACK...........: " Then
                         CLR_BARSMENU_BACK = ColoreDaRiga(line)
                         Continue Do
                     End If
-                    If FullLine = "CLR_MENU_COMMAND............: " Then
+                    If sLabel = "CLR_MENU_COMMAND............: " Then
                         CLR_MENU_COMMAND = ColoreDaRiga(line)
                         Continue Do
                     End If
-                    If FullLine = "CLR_RQD_FORECOLOR...........: " Then
+                    If sLabel = "CLR_RQD_FORECOLOR...........: " Then
                         CLR_RQD_FORECOLOR = ColoreDaRiga(line)
                         Continue Do
                     End If
