@@ -514,7 +514,7 @@ Public Class fMain
 
         Dim sSql As String
         Dim sConn As String
-        Dim busyConnection As OleDbConnection
+        Dim dbConnection As OleDbConnection
 
         Dim totRecord As Integer
         Dim iPerc As Integer
@@ -523,14 +523,14 @@ Public Class fMain
 
         'apro il data reader attivo
         sConn = "provider=Microsoft.Jet.OLEDB.4.0; Data Source = " & sPathDBase & "; Persist Security Info=False"
-        busyConnection = New OleDbConnection(sConn)
+        dbConnection = New OleDbConnection(sConn)
         Try
-            busyConnection.Open()
+            dbConnection.Open()
         Catch ex As Exception
             Try
                 sConn = "Provider=Microsoft.ACE.OLEDB.12.0; Data Source=" & sPathDBase & "; Persist Security Info=False;"
-                busyConnection = New OleDbConnection(sConn)
-                busyConnection.Open()
+                dbConnection = New OleDbConnection(sConn)
+                dbConnection.Open()
             Catch ex1 As Exception
                 MsgBox(ex.Message & vbCrLf & vbCrLf & ex1.Message, MsgBoxStyle.Information, "Attention")
                 ' Ends as a stop, with no rows left from an earlier export.
@@ -542,7 +542,7 @@ Public Class fMain
         End Try
 
         'la carico
-        cmd = New OleDbCommand(sSql, busyConnection)
+        cmd = New OleDbCommand(sSql, dbConnection)
         ' The first pass only counts rows, so the second pass can report a percentage. The reader
         ' must be closed before the command runs again on the same connection.
         rdr = cmd.ExecuteReader
@@ -686,7 +686,7 @@ Public Class fMain
             Loop
 
         End If
-        busyConnection.Close()
+        dbConnection.Close()
 
         ' Completion is not reported through the worker result. The timer sees FINISH and writes
         ' the output on the UI thread.
@@ -823,7 +823,7 @@ Public Class fMain
 
 
         Dim sConn As String
-        Dim busyConnection As OleDbConnection
+        Dim dbConnection As OleDbConnection
         Dim cmd As String
 
         'copio il file modello nel file di destinazione
@@ -832,14 +832,14 @@ Public Class fMain
         iProgCurr = 10
 
         sConn = "provider=Microsoft.Jet.OLEDB.4.0; Data Source = " & sFileName & "; Persist Security Info=False"
-        busyConnection = New OleDbConnection(sConn)
+        dbConnection = New OleDbConnection(sConn)
         Try
-            busyConnection.Open()
+            dbConnection.Open()
         Catch ex As Exception
             Try
                 sConn = "Provider=Microsoft.ACE.OLEDB.12.0; Data Source=" & sFileName & "; Persist Security Info=False;"
-                busyConnection = New OleDbConnection(sConn)
-                busyConnection.Open()
+                dbConnection = New OleDbConnection(sConn)
+                dbConnection.Open()
             Catch ex1 As Exception
                 MsgBox(ex.Message & vbCrLf & vbCrLf & ex1.Message, MsgBoxStyle.Information, "Attention")
                 STOPPED = True
@@ -855,19 +855,19 @@ Public Class fMain
         iProgCurr = 30
         ' These four tables are removed from the copy. tb_destinatari and tb_gruppi stay.
         cmd = "drop table [tb_utenti]"
-        Dim command1 As OleDbCommand = New OleDbCommand(cmd, busyConnection)
+        Dim command1 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
         command1.ExecuteNonQuery()
         iProgCurr = 40
         cmd = "drop table [tb_subscribe]"
-        Dim command2 As OleDbCommand = New OleDbCommand(cmd, busyConnection)
+        Dim command2 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
         command2.ExecuteNonQuery()
         iProgCurr = 50
         cmd = "drop table [tb_categorie]"
-        Dim command3 As OleDbCommand = New OleDbCommand(cmd, busyConnection)
+        Dim command3 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
         command3.ExecuteNonQuery()
         iProgCurr = 60
         cmd = "drop table [tb_cat_dest]"
-        Dim command4 As OleDbCommand = New OleDbCommand(cmd, busyConnection)
+        Dim command4 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
         command4.ExecuteNonQuery()
         iProgCurr = 70
 
@@ -877,12 +877,12 @@ Public Class fMain
             cmd &= "delete" & vbCrLf
             cmd &= "from tb_destinatari " & vbCrLf
             cmd &= "where tb_destinatari.sel = false" & vbCrLf
-            Dim command5 As OleDbCommand = New OleDbCommand(cmd, busyConnection)
+            Dim command5 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
             command5.ExecuteNonQuery()
         End If
 
-        busyConnection.Close()
-        busyConnection = Nothing
+        dbConnection.Close()
+        dbConnection = Nothing
 
         iProgCurr = 80
 
