@@ -819,12 +819,12 @@ Public Class fMain
         End If
     End Sub
 
-    Private Sub wrkDropTB_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles wrkDropTB.DoWork
+    Private Sub wrkDropTB_DoWork(sender As Object, e As DoWorkEventArgs) Handles wrkDropTB.DoWork
 
 
         Dim sConn As String
         Dim dbConnection As OleDbConnection
-        Dim cmd As String
+        Dim sSql As String
 
         'copio il file modello nel file di destinazione
         My.Computer.FileSystem.CopyFile(sPathDBase, sFileName, True)
@@ -851,33 +851,32 @@ Public Class fMain
 
 
         'svuoto le tabelle
-        cmd = ""
         iProgCurr = 30
         ' These four tables are removed from the copy. tb_destinatari and tb_gruppi stay.
-        cmd = "drop table [tb_utenti]"
-        Dim command1 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
+        sSql = "drop table [tb_utenti]"
+        Dim command1 As OleDbCommand = New OleDbCommand(sSql, dbConnection)
         command1.ExecuteNonQuery()
         iProgCurr = 40
-        cmd = "drop table [tb_subscribe]"
-        Dim command2 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
+        sSql = "drop table [tb_subscribe]"
+        Dim command2 As OleDbCommand = New OleDbCommand(sSql, dbConnection)
         command2.ExecuteNonQuery()
         iProgCurr = 50
-        cmd = "drop table [tb_categorie]"
-        Dim command3 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
+        sSql = "drop table [tb_categorie]"
+        Dim command3 As OleDbCommand = New OleDbCommand(sSql, dbConnection)
         command3.ExecuteNonQuery()
         iProgCurr = 60
-        cmd = "drop table [tb_cat_dest]"
-        Dim command4 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
+        sSql = "drop table [tb_cat_dest]"
+        Dim command4 As OleDbCommand = New OleDbCommand(sSql, dbConnection)
         command4.ExecuteNonQuery()
         iProgCurr = 70
 
         'in base al tipo di estrazione elimino i record
         If Not bGetAllcontacts Then
-            cmd = ""
-            cmd &= "delete" & vbCrLf
-            cmd &= "from tb_destinatari " & vbCrLf
-            cmd &= "where tb_destinatari.sel = false" & vbCrLf
-            Dim command5 As OleDbCommand = New OleDbCommand(cmd, dbConnection)
+            sSql = ""
+            sSql &= "delete" & vbCrLf
+            sSql &= "from tb_destinatari " & vbCrLf
+            sSql &= "where tb_destinatari.sel = false" & vbCrLf
+            Dim command5 As OleDbCommand = New OleDbCommand(sSql, dbConnection)
             command5.ExecuteNonQuery()
         End If
 
